@@ -467,7 +467,7 @@ Next_Fileadd:
 
         'Stream the file names to the load service
         If Flash8kFlg = True Then
-            ' The flash routine follows whichever flag was set while linking or loading the list.
+            ' The flash routine follows whichever flag was set while linking.
             ErrorCode = flash_websvc(Rdg)
         ElseIf Flash9kFlg = True Then
             ErrorCode = flash_9k_websvc(Rdg)
@@ -599,9 +599,6 @@ Next_Fileadd:
         Loop
 
         FileClose(1)
-
-        Flash8kFlg = False
-        Flash9kFlg = True
 
         If Flash8kFlg = True Then
             ' 64512 = 63 × 1024 bytes.
@@ -740,9 +737,9 @@ Bad_list:
                             Else
 
                                 ' This fallback runs when the model field is neither 8065 nor
-                                ' 9065. Only the first character of the whole reply is tested: "9"
+                                ' 9065. Only the first character of the model field is tested: "9"
                                 ' selects the 9k flash routine and anything else the 8k routine.
-                                Model = Mid(Rbuf, 1, 1)
+                                Model = Mid(Model, 1, 1)
                                 If Val(Model) = CDbl("9") Then
                                     'Could be a 9055
                                     txtResults.Text = txtResults.Text & NL & "Found an unknown 9k Contoso Server, Model " & Model
@@ -1068,6 +1065,12 @@ Bad_list:
         ' ChDir runs first, so bare names from fileBox, and userlist.txt, resolve in the folder
         ' being shown when FileLen and FileOpen use them.
         fileBox.Path = Dir1.Path
+    End Sub
+
+    Private Sub fileBox_DoubleClick(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles fileBox.DoubleClick
+        'Refresh the file and directory list boxes
+        Dir1.Refresh()
+        fileBox.Refresh()
     End Sub
 
     Private Sub MainForm_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
