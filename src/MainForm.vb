@@ -322,10 +322,14 @@ Next_Line:
         End If
 
 Next_Fileadd:
-        ' 64512 = 63 × 1024 bytes. This check runs on every path that reaches Next_Fileadd,
-        ' including refused names, but not after Exit Sub.
-        If LoadSize > 64512 Then
+        ' 64512 = 63 × 1024 bytes, and 261120 = 255 × 1024 bytes for 9k units. This check runs on
+        ' every path that reaches Next_Fileadd, including refused names, but not after Exit Sub.
+        If LoadSize > 64512 And Not Flash9kFlg Then
             Err1 = MsgBox("Total file size exceeds 63K.  Resize or delete some files")
+            cmdLdFlash.Enabled = False
+            Beep()
+        ElseIf LoadSize > 261120 Then
+            Err1 = MsgBox("Total file size exceeds 255K.  Resize or delete some files")
             cmdLdFlash.Enabled = False
             Beep()
         End If
@@ -691,6 +695,7 @@ Bad_list:
                         txtResults.Text = "Link created to gpib0 server " & ServerName
                         'Parse the returned server name and set it to the first word
                         endstr = InStr(IntfcName, Chr(0))
+                        If endstr = 0 Then endstr = Len(IntfcName) + 1
                         server = Strings.Left(IntfcName, endstr - 1)
 
                         Rbuf = SPACE80S
@@ -758,6 +763,7 @@ Bad_list:
                 ElseIf InStr(IntfcName, "inst") Then
                     ErrorCode = create_link(ServerName, 33, 0, 0, Linknum)
                     If ErrorCode = 0 Then
+                        budlink = Linknum
                         'A GPIB Controller based inst0 interface was detected
                         txtResults.Text = "Found a GPIB Server"
 
@@ -788,6 +794,7 @@ Bad_list:
                                             budlink = Linknum
                                             'Parse the returned server name and set it to the first word
                                             endstr = InStr(IntfcName, Chr(0))
+                                            If endstr = 0 Then endstr = Len(IntfcName) + 1
                                             server = Strings.Left(IntfcName, endstr - 1)
 
                                             txtResults.Text = txtResults.Text & NL & RTrim(Rbuf)
@@ -807,6 +814,7 @@ Bad_list:
                                             budlink = Linknum
                                             'Parse the returned server name and set it to the first word
                                             endstr = InStr(IntfcName, Chr(0))
+                                            If endstr = 0 Then endstr = Len(IntfcName) + 1
                                             server = Strings.Left(IntfcName, endstr - 1)
 
                                             txtResults.Text = txtResults.Text & NL & RTrim(Rbuf)
@@ -940,17 +948,20 @@ Bad_list:
                     Beep()
                 End If
             Else
+                txtError.Text = "Interface name query error" & Str(ErrorCode) & " - Retry"
+                txtError.Visible = True
+                Beep()
             End If 'End of interfacename test
         End If
 
         ' LoadSize is recomputed after every link attempt because lstFiles keeps its rows across
         ' relinking. FileLen resolves each bare name against the current directory, so a listed
-        ' file that has since gone raises an error here.
+        ' file that is not there adds nothing to the total.
         LoadSize = 0
         If lstFiles.Items.Count >= 1 Then
             For i = 0 To lstFiles.Items.Count - 1
                 File = Support.GetItemString(lstFiles, i)
-                FileSize = FileLen(File)
+                If Dir(File) <> "" Then FileSize = FileLen(File) Else FileSize = 0
                 LoadSize = LoadSize + FileSize
             Next
         End If
@@ -1014,15 +1025,17 @@ Bad_list:
     End Sub
 
     ''' <summary>
-    ''' This spins until delaytime seconds have passed. No messages are processed meanwhile, so the
-    ''' form neither repaints nor reacts to input.
+    ''' This sleeps in 10 ms steps until delaytime seconds have passed, or until Timer goes back to 0
+    ''' at midnight. No messages are processed meanwhile, so the form neither repaints nor reacts to
+    ''' input.
     ''' </summary>
     Private Sub Tdelay(ByRef delaytime As Object)
         Dim StartTime As Integer
         ' The Integer assignment rounds StartTime to a whole second, so a delay of 1 returns
         ' roughly 0.5 to 1.5 seconds after the call.
         StartTime = DateAndTime.Timer
-        Do Until DateAndTime.Timer >= StartTime + delaytime
+        Do Until DateAndTime.Timer >= StartTime + delaytime Or DateAndTime.Timer + 1 < StartTime
+            Threading.Thread.Sleep(10)
         Loop
     End Sub
 

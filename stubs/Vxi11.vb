@@ -75,11 +75,12 @@ Module Vxi11
     End Function
 
     ''' <summary>
-    ''' The current unit's interface name, ended by Chr(0).
+    ''' Writes the current unit's interface name, ended by Chr(0), over the caller's preset buffer
+    ''' and cuts it at the buffer's length, so a name as long as the buffer comes back with no Chr(0).
     ''' </summary>
     Function interface_name(ByVal index As Integer, ByRef name As String) As Short
         If current Is Nothing Then Return 1
-        name = current.Intfc & Chr(0)
+        name = Strings.Left(current.Intfc & Chr(0) & name, Len(name))
         Return 0
     End Function
 

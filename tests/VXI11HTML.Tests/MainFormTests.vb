@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Each test opens MainForm as the program does and presses its buttons as a user does. Paths that
-''' open a MsgBox wait for an answer, so they are left to hand runs.
+''' open a MsgBox wait for an answer, so apart from the size limits of Add Selected File they are
+''' left to hand runs.
 ''' </summary>
 Public Class MainFormTests
     Implements IDisposable
@@ -43,6 +44,24 @@ Public Class MainFormTests
         form.combSrvrs.Text = unit
         form.cmdLink.PerformClick()
     End Sub
+
+    ''' <summary>
+    ''' Presses button, closes each message box that it opens and returns how many there were.
+    ''' </summary>
+    Private Function MessageBoxesOf(ByVal button As Button) As Integer
+        Dim boxes As Integer
+        Using closer As New Timer With {.Interval = 200}
+            AddHandler closer.Tick, Sub()
+                                        For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(shown) shown IsNot form).ToList()
+                                            box.Close()
+                                            boxes = boxes + 1
+                                        Next
+                                    End Sub
+            closer.Start()
+            button.PerformClick()
+        End Using
+        Return boxes
+    End Function
 
     Private Sub Press(ByVal target As Object, ByVal handler As String)
         target.GetType().GetMethod(handler, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, New Object() {EventArgs.Empty})
@@ -106,6 +125,9 @@ Public Class MainFormTests
     <InlineData("u inst0 33 1 Contoso, 8055, 1, 1.0", "Found a Model 8055")>
     <InlineData("u inst0 33 1 Other, 1234, 1, 1.0", "CAUTION - This is not a Contoso")>
     <InlineData("u inst0 0 1 Contoso, 8055, 1, 1.0", " 1 instruments found")>
+    <InlineData("u gpib0-lan-controller 32 1 Contoso, 8065, 1, 1.0", "Found a Contoso 8065 Server")>
+    <InlineData("u inst0-lan-controller 33 1 Contoso, 8055, 1, 1.0", "Found a Model 8055")>
+    <InlineData("u inst0-lan-controller 33 1 Contoso, 9055, 1, 1.0", "Found a Model 9055")>
     Public Sub LinkReportsEachOtherBranch(ByVal unit As String, ByVal found As String)
         Units(unit)
         Link("u")
@@ -177,6 +199,18 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
+    Public Sub AddSelectedFileAllows255KOnA9kUnit()
+        Link("ctl9065")
+        Dim folder As String = Browse("big.gif")
+        IO.File.WriteAllBytes(IO.Path.Combine(folder, "big.gif"), New Byte(204799) {})
+        form.fileBox.SelectedIndex = 0
+        Assert.Equal(0, MessageBoxesOf(form.cmdAddFile))
+        Assert.True(form.cmdLdFlash.Enabled)
+        Assert.Equal(1, MessageBoxesOf(form.cmdAddFile))
+        Assert.False(form.cmdLdFlash.Enabled)
+    End Sub
+
+    <Fact>
     Public Sub AddAllFilesListsEveryShownFile()
         Link("ctl9065")
         Browse("404.html", "500.html", "index.html", "logo.gif")
@@ -196,6 +230,16 @@ Public Class MainFormTests
         Assert.StartsWith("File name is too long", form.txtError.Text)
         Assert.True(form.Flash8kFlg)
         Assert.False(form.Flash9kFlg)
+    End Sub
+
+    <Fact>
+    Public Sub RelinkTotalsOnlyTheListedFilesStillThere()
+        Link("ctl9065")
+        Dim folder As String = Browse("404.html", "500.html", "index.html")
+        form.cmdAddAll.PerformClick()
+        IO.File.Delete(IO.Path.Combine(folder, "500.html"))
+        form.cmdLink.PerformClick()
+        Assert.Equal("3.00", form.txtLoadSize.Text)
     End Sub
 
     <Fact>
