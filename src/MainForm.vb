@@ -791,7 +791,6 @@ Bad_list:
                                             Flash8kFlg = True
                                             Flash9kFlg = False
 
-                                            budlink = Linknum
                                             'Parse the returned server name and set it to the first word
                                             endstr = InStr(IntfcName, Chr(0))
                                             If endstr = 0 Then endstr = Len(IntfcName) + 1
@@ -811,7 +810,6 @@ Bad_list:
                                             Flash8kFlg = False
                                             Flash9kFlg = True
 
-                                            budlink = Linknum
                                             'Parse the returned server name and set it to the first word
                                             endstr = InStr(IntfcName, Chr(0))
                                             If endstr = 0 Then endstr = Len(IntfcName) + 1
