@@ -718,7 +718,7 @@ Bad_list:
                             Model = LTrim(Model)
                             ' Val reads only the leading digits, so a field such as "8065A" still
                             ' matches 8065.
-                            If Val(Model) = CDbl("8065") Then
+                            If Val(Model) = 8065 Then
                                 txtResults.Text = txtResults.Text & NL & "Found a Contoso 8065 Server"
                                 txtResults.Text = txtResults.Text & NL & RTrim(Rbuf)
                                 txtError.Visible = False
@@ -729,7 +729,7 @@ Bad_list:
                                 Flash8kFlg = True
                                 Flash9kFlg = False
 
-                            ElseIf Val(Model) = CDbl("9065") Then
+                            ElseIf Val(Model) = 9065 Then
                                 txtResults.Text = txtResults.Text & NL & "Found a Contoso 9065 Server"
                                 txtResults.Text = txtResults.Text & NL & RTrim(Rbuf)
                                 txtError.Visible = False
@@ -745,7 +745,7 @@ Bad_list:
                                 ' 9065. Only the first character of the model field is tested: "9"
                                 ' selects the 9k flash routine and anything else the 8k routine.
                                 Model = Mid(Model, 1, 1)
-                                If Val(Model) = CDbl("9") Then
+                                If Val(Model) = 9 Then
                                     'Could be a 9055
                                     txtResults.Text = txtResults.Text & NL & "Found an unknown 9k Contoso Server, Model " & Model
                                     Flash8kFlg = False
