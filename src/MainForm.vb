@@ -168,9 +168,9 @@ Next_Line:
                                             File = ""
                                         Else
                                             Answer = MsgBox("Possible bad file type. Expecting .html, .css, .xsd, .gif, .hgl, .jpg or .png type files. Load anyway?", MsgBoxStyle.YesNo, "Questionable File Type")
-                                            ' 7 is MsgBoxResult.No. Answering No abandons the rest
-                                            ' of the scan and keeps the files already listed.
-                                            If Answer = 7 Then
+                                            ' Answering No abandons the rest of the scan and keeps
+                                            ' the files already listed.
+                                            If Answer = MsgBoxResult.No Then
                                                 Exit Sub
                                             Else
                                                 lstFiles.Items.Insert(HFileCtr, File)
@@ -295,7 +295,7 @@ Next_Line:
                                         File = ""
                                     Else
                                         Answer = MsgBox("File type not .html, .css, .xsd, .gif, .hgl, .jpg or .png type files.  Load anyway?", MsgBoxStyle.YesNo, "Unexpected file type")
-                                        If Answer = 7 Then
+                                        If Answer = MsgBoxResult.No Then
                                             Exit Sub
                                         Else
                                             lstFiles.Items.Insert(HFileCtr, File)
@@ -571,7 +571,7 @@ Next_Fileadd:
                                                 File = ""
                                             Else
                                                 Answer = MsgBox("File type not .html, .css, .xsd, .gif, .hgl, .jpg or .png type files.  Load anyway?", MsgBoxStyle.YesNo, "Unexpected file type")
-                                                If Answer = 7 Then
+                                                If Answer = MsgBoxResult.No Then
                                                     ' File 1 is closed on every way out so the next
                                                     ' press can open it again.
                                                     FileClose(1)
