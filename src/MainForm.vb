@@ -431,7 +431,6 @@ Next_Fileadd:
         ' form's Rdg.
         Dim Rdg As String
         Dim Cmd As String
-        Dim Num As Object
 
         txtError.Visible = False
 
@@ -439,10 +438,9 @@ Next_Fileadd:
         txtResults.Refresh()
 
         'Create a dummy delay
-        Num = 1
         ' Tdelay busy-waits on the UI thread, so the status text is refreshed before the wait to
         ' stay visible during it.
-        Call Tdelay(Num)
+        Call Tdelay(1)
 
         Cmd = ""
         Rdg = ""
@@ -466,8 +464,7 @@ Next_Fileadd:
         txtResults.Refresh()
 
         'Force a delay loop
-        Num = 1
-        Call Tdelay(Num)
+        Call Tdelay(1)
 
         'Stream the file names to the load service
         If Flash8kFlg = True Then
