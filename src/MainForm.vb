@@ -438,7 +438,7 @@ Next_Fileadd:
         txtResults.Refresh()
 
         'Create a dummy delay
-        ' Tdelay busy-waits on the UI thread, so the status text is refreshed before the wait to
+        ' Tdelay blocks the UI thread, so the status text is refreshed before the wait to
         ' stay visible during it.
         Call Tdelay(1)
 
