@@ -986,7 +986,6 @@ Bad_list:
         txtResults.Text = ""
         txtRev.Text = Rev
         txtError.Text = ""
-        txtError.Text = ""
 
         txtResults.Text = "Find Server and re-link when reboot is complete or Exit the load program"
 
