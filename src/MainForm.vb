@@ -631,7 +631,7 @@ Bad_list:
         Dim numbytes As Integer
         Dim Bytecmd As Integer
         Dim endstr As Short
-        Dim bstate As Short
+        Dim ReadDelay As Short
         Dim IntfcName As String
         Dim Inst As String
 
@@ -881,11 +881,11 @@ Bad_list:
                                 Beep()
                             Else
 
-                                bstate = 10 ' delay in milliseconds
+                                ReadDelay = 10 ' delay in milliseconds
                                 Bytecmd = 128
                                 Rbuf = SPACE80S
                                 numbytes = Len(Rbuf) 'NUMBYTES
-                                ErrorCode = device_read(udlink, Bytecmd, Rbuf, numbytes, Str(bstate))
+                                ErrorCode = device_read(udlink, Bytecmd, Rbuf, numbytes, Str(ReadDelay))
                                 If ErrorCode Then
                                     txtError.Text = "Device Read Error" & Str(ErrorCode)
                                     txtError.Visible = True
